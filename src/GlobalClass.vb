@@ -388,7 +388,7 @@ Friend Class GlobalClass
             Pr_name = ED.Encrypt(Product_Name)
             Pr_version = ED.Encrypt(Product_Version)
             Act_code = ED.Encrypt(ActivationCode)
-            check_counter = ED.Encrypt(Check_Counter.ToString())
+            check_counter = ED.Encrypt(GlobalVariables.Check_Counter.ToString())
 
             Trial = ED.Encrypt(Registration_Type.Trial.ToString())
             Expired = ED.Encrypt(Registration_Type.Expired.ToString())
@@ -439,7 +439,7 @@ Friend Class GlobalClass
                 Return True
             End If
 
-            Dim cation_code As Object = SWkey.GetValue("Act_code")
+            Dim cation_code As Object = SWkey.GetValue("Act_Code")
             Dim type As Object = SWkey.GetValue("Type")
             If cation_code Is Nothing Or type Is Nothing And cation_code.ToString = "" Then
                 setCheckingValue(SWkey, Act_code, check_counter, Expired)

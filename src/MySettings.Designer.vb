@@ -15,4 +15,13 @@ Partial Friend NotInheritable Class MySettings
             Return defaultInstance
         End Get
     End Property
+    
+    <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:8642/")>  _
+    Public ReadOnly Property LicenceServer() As String
+        Get
+            Return CType(Me("LicenceServer"),String)
+        End Get
+    End Property
 End Class
