@@ -54,6 +54,7 @@ Friend Module GlobalVariables
         Expired
     End Enum
 
+    'Left at 0 while the product's key was there before this start
     Friend Enum EntryType
         Mew = 1
     End Enum
