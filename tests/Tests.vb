@@ -127,7 +127,8 @@ Public Class AddInTests
             AddHandler timer.Tick,
                 Sub()
                     For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
-                        If Not answered.Add(dialog) Then Continue For
+                        ' A form is answered once shown: frmBookManager's Load pumps messages before it fills the tree
+                        If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)) OrElse Not answered.Add(dialog) Then Continue For
                         If dialog.GetType().Name = "MessageBoxForm" Then
                             shown.Add(CStr(dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)))
                             dialog.Close()
