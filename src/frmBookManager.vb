@@ -6,7 +6,7 @@ Public Class frmBookManager
     Dim oXL As Excel.Application = Globals.ThisAddIn.Application
     Dim onlySheet As Boolean = False
 
-    Private Sub frmSheetNav_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmBookManager_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Application.DoEvents()
         ' The button caption picks the mode: "Close" expands to the active sheet, "Ok" selects
         ' only the active workbook.
