@@ -116,7 +116,6 @@ Namespace Microsoft.Office.Core
 
     ''' <summary>The ribbon control whose callback Excel calls.</summary>
     Public Interface IRibbonControl
-        ReadOnly Property Id As String
     End Interface
 
 End Namespace

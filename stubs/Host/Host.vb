@@ -16,7 +16,7 @@ Module Host
         Dim ribbon As New FlowLayoutPanel() With {.Dock = DockStyle.Fill}
         For Each button As XElement In XDocument.Parse(addIn.GetCustomUI("Microsoft.Excel.Workbook")).Descendants()
             If button.Name.LocalName <> "button" Then Continue For
-            Dim control As New RibbonControl(button.@id)
+            Dim control As New RibbonControl()
             Dim callback As String = button.@onAction
             Dim command As New Button() With {.Text = button.@label, .AutoSize = True}
             AddHandler command.Click, Sub() CallByName(addIn, callback, CallType.Method, control)
@@ -35,10 +35,5 @@ Module Host
 
     Private Class RibbonControl
         Implements IRibbonControl
-        Public ReadOnly Property Id As String Implements IRibbonControl.Id
-
-        Public Sub New(ByVal id As String)
-            _Id = id
-        End Sub
     End Class
 End Module
